@@ -406,7 +406,7 @@ Public Class Frm_Menu
             MSComm1.PortOpen = False
             BT_Connetti.Text = "Connetti"
         Else
-            MSComm1.Settings = CMB_Velocita.Text & "N,8,1"
+            MSComm1.Settings = CMB_Velocita.Text & ",N,8,1"
             ' Strips the "COM" prefix, so "COM3" becomes port 3.
             Temp = Mid(ComboCOM.Text, 4)
             MSComm1.CommPort = CShort(Temp)
