@@ -131,7 +131,10 @@ Public Class Frm_Menu
             BT_Lettura.Enabled = False
             BT_RichiestaID.Enabled = False
             BT_Scrittura.Enabled = False
-            ' Closing the port also stops the timeout and any send in progress.
+            ' Closing the port also stops the timeout and any send in progress, so a read in progress
+            ' closes its file here instead of on timeout.
+            If Variabili.COMANDO = "R" Then Funzioni.Chiudi_File_Stream()
+            Variabili.COMANDO = ""
             Timout_OnOff(False)
             Timer_InvioSeriale.Enabled = False
         End If
@@ -545,20 +548,23 @@ Public Class Frm_Menu
         Dim MyStreamReader As StreamReader
         Dim leggi(150) As Char
         Dim lunghezza_stringa As String
+        Dim caratteri_letti As Integer
         MyFileStream = New FileStream(Variabili.PERCORSO_MBF, FileMode.Open, FileAccess.Read)
         MyStreamReader = New StreamReader(MyFileStream)
         Variabili.NUM_BYTE = 0
-        ' The file is sent in blocks of 129 characters, each written to the port at once.
-        ' Refreshing the timeout after each block keeps a long transfer from being counted as a
-        ' failure.
-        Do While (MyStreamReader.Read(leggi, a, 129) <> 0)
+        ' The file is sent in blocks of up to 129 characters, each written to the port at once; only
+        ' the characters read are sent. Refreshing the timeout after each block keeps a long
+        ' transfer from being counted as a failure.
+        caratteri_letti = MyStreamReader.Read(leggi, a, 129)
+        Do While (caratteri_letti <> 0)
             lunghezza_stringa = ""
-            For i = 0 To 128
+            For i = 0 To caratteri_letti - 1
                 lunghezza_stringa = lunghezza_stringa & CStr(leggi(i))
             Next i
             Invio_Seriale_Immediato(lunghezza_stringa)
             Timout_OnOff(True)
             Funzioni.Delay(0.015)
+            caratteri_letti = MyStreamReader.Read(leggi, a, 129)
         Loop
         MyStreamReader.Close()
 

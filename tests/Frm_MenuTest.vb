@@ -112,12 +112,16 @@ Public Class Frm_MenuTest
 
     <Fact>
     Public Sub Scrittura_ScriveIlFileComePrimaTraccia()
-        ' Every character code from 0 to 255, in two blocks of 129.
+        ' Every character code from 0 to 255, in two blocks of 129; then a track that ends with a
+        ' partial block.
         Dim Contenuto As New String(Enumerable.Range(0, 258).Select(Function(i) ChrW(i Mod 256)).ToArray())
+        Dim Parziale As String = Contenuto.Substring(0, 200)
         Using b As New Banco()
             b.Connetti()
             b.Scrivi(Contenuto)
             Assert.Equal(Contenuto & Vuota.Substring(258), b.Leggi())
+            b.Scrivi(Parziale)
+            Assert.Equal(Contenuto & Parziale & Vuota.Substring(458), b.Leggi())
         End Using
     End Sub
 
