@@ -219,9 +219,9 @@ Public Class Frm_Menu
         Minuti = CStr(Now.Minute)
         Secondi = CStr(Now.Second)
         ' Pads each field to two digits; 9 becomes "09".
-        If CDbl(Ora) < 10 Then Ora = CStr("0") & CStr(Ora)
-        If CDbl(Minuti) < 10 Then Minuti = CStr("0") & CStr(Minuti)
-        If CDbl(Secondi) < 10 Then Secondi = CStr("0") & CStr(Secondi)
+        If CDbl(Ora) < 10 Then Ora = "0" & Ora
+        If CDbl(Minuti) < 10 Then Minuti = "0" & Minuti
+        If CDbl(Secondi) < 10 Then Secondi = "0" & Secondi
 
         Variabili.TIMOUT_RIMANENTE -= 1
         StatusBar_Timout.Text = "Timeout: " & CStr(Variabili.TIMOUT_RIMANENTE) & " secondi"
@@ -327,7 +327,6 @@ Public Class Frm_Menu
     Private Function Controllo_Comando(ByVal stringa As String) As Boolean
         Dim Operazione_Riuscita As Boolean
 
-        Dim informazione As String
         Dim informazione1 As String
         Dim informazione2 As String
         Operazione_Riuscita = False
@@ -341,9 +340,9 @@ Public Class Frm_Menu
         Secondi = CStr(Now.Second)
         Ora = CStr(Now.Hour)
         Minuti = CStr(Now.Minute)
-        If CDbl(Ora) < 10 Then Ora = CStr("0") & CStr(Ora)
-        If CDbl(Minuti) < 10 Then Minuti = CStr("0") & CStr(Minuti)
-        If CDbl(Secondi) < 10 Then Secondi = CStr("0") & CStr(Secondi)
+        If CDbl(Ora) < 10 Then Ora = "0" & Ora
+        If CDbl(Minuti) < 10 Then Minuti = "0" & Minuti
+        If CDbl(Secondi) < 10 Then Secondi = "0" & Secondi
 
         Select Case Variabili.COMANDO
 
@@ -403,16 +402,13 @@ Public Class Frm_Menu
 
 #Region " Pulsante Connetti Click "
     Private Sub BT_Connetti_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BT_Connetti.Click
-        Dim Temp As String
-
         If MSComm1.PortOpen Then
             MSComm1.PortOpen = False
             BT_Connetti.Text = "Connetti"
         Else
             MSComm1.Settings = CMB_Velocita.Text & ",N,8,1"
             ' Strips the "COM" prefix, so "COM3" becomes port 3.
-            Temp = Mid(ComboCOM.Text, 4)
-            MSComm1.CommPort = CShort(Temp)
+            MSComm1.CommPort = CShort(Mid(ComboCOM.Text, 4))
             ' A port that fails to open is caught by the PortOpen check below instead of raising.
             On Error Resume Next
             MSComm1.PortOpen = True
@@ -498,8 +494,6 @@ Public Class Frm_Menu
 
 #Region "Apri File ... "
     Private Function Apri_File() As Boolean
-        Dim Carica_ok As Boolean
-        Carica_ok = False
         'Carica il file
         OpenFile.InitialDirectory = CStr(Variabili.Percorso_SFW)
 
@@ -520,9 +514,6 @@ Public Class Frm_Menu
 
 #Region " Salva File "
     Private Function Salva_File() As Boolean
-        Dim Carica_ok As Boolean
-        Carica_ok = False
-
         SaveFile.InitialDirectory = CStr(Variabili.Percorso_SFW)
 
         SaveFile.CheckPathExists = True
@@ -544,7 +535,6 @@ Public Class Frm_Menu
     Private Sub Leggi_File()
         Dim MyFileStream As FileStream
         Dim i As Integer
-        Dim a As Integer
         Dim MyStreamReader As StreamReader
         Dim leggi(150) As Char
         Dim lunghezza_stringa As String
@@ -555,16 +545,16 @@ Public Class Frm_Menu
         ' The file is sent in blocks of up to 129 characters, each written to the port at once; only
         ' the characters read are sent. Refreshing the timeout after each block keeps a long
         ' transfer from being counted as a failure.
-        caratteri_letti = MyStreamReader.Read(leggi, a, 129)
+        caratteri_letti = MyStreamReader.Read(leggi, 0, 129)
         Do While (caratteri_letti <> 0)
             lunghezza_stringa = ""
             For i = 0 To caratteri_letti - 1
-                lunghezza_stringa = lunghezza_stringa & CStr(leggi(i))
+                lunghezza_stringa = lunghezza_stringa & leggi(i)
             Next i
             Invio_Seriale_Immediato(lunghezza_stringa)
             Timout_OnOff(True)
             Funzioni.Delay(0.015)
-            caratteri_letti = MyStreamReader.Read(leggi, a, 129)
+            caratteri_letti = MyStreamReader.Read(leggi, 0, 129)
         Loop
         MyStreamReader.Close()
 
@@ -584,7 +574,7 @@ Public Class Frm_Menu
     ''' Bounces the bar between Minimum and Maximum, one step per 45 ms tick.
     ''' </summary>
     Private Sub Timer_ProgressBar_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer_ProgressBar.Tick
-        If CStr(Variabili.PROGRESS_SENSO) = "-" Then
+        If Variabili.PROGRESS_SENSO = "-"c Then
             If ProgressBar.Value > ProgressBar.Minimum Then
                 ProgressBar.Value -= 1
             Else

@@ -28,7 +28,6 @@ Module Funzioni
     Public Sub Delay(ByVal dblSecs As Double)
         Const OneSec As Double = 1.0# / (1440.0# * 60.0#)
         Dim dblWaitTil As Date
-        Now.AddSeconds(OneSec)
         dblWaitTil = Now.AddSeconds(OneSec).AddSeconds(dblSecs)
         ' Pumps window messages while waiting so the form stays responsive; zero or negative
         ' seconds end on the next clock check.
