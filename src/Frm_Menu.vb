@@ -236,30 +236,30 @@ Public Class Frm_Menu
             Select Case Variabili.COMANDO
                 'Interrogazione
                 Case "I"
-                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Richiesta Identità ERROR" & Chr(13) & Chr(10))
+                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Richiesta Identità ERROR" & vbCrLf)
                 Case "R"
                     ' A read ends only by timeout, once the module stops sending. It counts as
                     ' successful only if more bytes than MEMORIE_BYTE arrived; with 4 memories
                     ' that means at least 524289.
                     If Byte_Letti > Variabili.MEMORIE_BYTE Then
-                        TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Lettura OK" & Chr(13) & Chr(10))
+                        TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Lettura OK" & vbCrLf)
                         Operazione_Riuscita = True
                         Byte_Letti = 0
                     Else
-                        TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Lettura ERROR" & Chr(13) & Chr(10))
+                        TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Lettura ERROR" & vbCrLf)
                         Operazione_Riuscita = False
                     End If
                     ' The output file is closed on both outcomes so a failed read does not leave
                     ' it open.
                     Funzioni.Chiudi_File_Stream()
                 Case "W"
-                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Scrittura ERROR" & Chr(13) & Chr(10))
+                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Scrittura ERROR" & vbCrLf)
                     Operazione_Riuscita = False
                 Case "E"
-                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Totale ERROR" & Chr(13) & Chr(10))
+                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Totale ERROR" & vbCrLf)
                     Operazione_Riuscita = False
                 Case "e"
-                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Ultima Traccia ERROR" & Chr(13) & Chr(10))
+                    TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Ultima Traccia ERROR" & vbCrLf)
                     Operazione_Riuscita = False
             End Select
             ' On failure, Attiva_Pulsanti still enables the ID button, so the module can be
@@ -362,8 +362,8 @@ Public Class Frm_Menu
                 ' Each memory is 128 KiB, so 4 memories give 524288 bytes. A single digit (at most
                 ' 9) gives 1179648, which still fits an Integer.
                 Variabili.MEMORIE_BYTE = Variabili.MEMORIE * 1024 * 128
-                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": " & informazione1 & " (" & informazione2 & ")" & Chr(13) & Chr(10))
-                TXT_ricevuto.AppendText(ora & "." & minuti & "." & secondi & ": Rilevate " & Cstr(Variabili.Memorie) & " memorie;" & Chr(13) & Chr(10))
+                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": " & informazione1 & " (" & informazione2 & ")" & vbCrLf)
+                TXT_ricevuto.AppendText(ora & "." & minuti & "." & secondi & ": Rilevate " & Cstr(Variabili.Memorie) & " memorie;" & vbCrLf)
                 StatusBar_Memorie.Text = "Memorie: " & CStr(Variabili.MEMORIE)
                 Variabili.COMANDO = ""
                 Timout_OnOff(False)
@@ -380,19 +380,19 @@ Public Class Frm_Menu
             Case "W"
                 ' The file is sent only after the module has answered W with a terminated reply.
                 Leggi_File()
-                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Scrittura Terminata" & Chr(13) & Chr(10))
+                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Scrittura Terminata" & vbCrLf)
                 Variabili.COMANDO = ""
                 Attiva_Tutti_Pulsanti(True)
                 Timout_OnOff(False)
 
             Case "E"
-                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Totale OK" & Chr(13) & Chr(10))
+                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Totale OK" & vbCrLf)
                 Variabili.COMANDO = ""
                 Attiva_Tutti_Pulsanti(True)
                 Timout_OnOff(False)
 
             Case "e"
-                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Ultima Traccia OK" & Chr(13) & Chr(10))
+                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Cancellazione Ultima Traccia OK" & vbCrLf)
                 Variabili.COMANDO = ""
                 Attiva_Tutti_Pulsanti(True)
                 Timout_OnOff(False)
