@@ -26,12 +26,12 @@ Public Class Frm_Menu
 
 #Region " Aggiorna_COM "
     Private Sub Aggiorna_COM()
-        Dim Num_COM As Integer
+        Dim Porta As Integer
 
         ComboCOM.Items.Clear()
-        For Num_COM = 1 To Variabili.Num_COM
-            ComboCOM.Items.Add("COM" & CStr(Num_COM))
-        Next Num_COM
+        For Porta = 1 To Variabili.Num_COM
+            ComboCOM.Items.Add("COM" & CStr(Porta))
+        Next Porta
     End Sub
 #End Region
 
@@ -363,7 +363,7 @@ Public Class Frm_Menu
                 ' 9) gives 1179648, which still fits an Integer.
                 Variabili.MEMORIE_BYTE = Variabili.MEMORIE * 1024 * 128
                 TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": " & informazione1 & " (" & informazione2 & ")" & vbCrLf)
-                TXT_ricevuto.AppendText(ora & "." & minuti & "." & secondi & ": Rilevate " & Cstr(Variabili.Memorie) & " memorie;" & vbCrLf)
+                TXT_Ricevuto.AppendText(Ora & "." & Minuti & "." & Secondi & ": Rilevate " & CStr(Variabili.MEMORIE) & " memorie;" & vbCrLf)
                 StatusBar_Memorie.Text = "Memorie: " & CStr(Variabili.MEMORIE)
                 Variabili.COMANDO = ""
                 Timout_OnOff(False)
@@ -537,21 +537,21 @@ Public Class Frm_Menu
         Dim i As Integer
         Dim MyStreamReader As StreamReader
         Dim leggi(150) As Char
-        Dim lunghezza_stringa As String
+        Dim blocco As String
         Dim caratteri_letti As Integer
         MyFileStream = New FileStream(Variabili.PERCORSO_MBF, FileMode.Open, FileAccess.Read)
         MyStreamReader = New StreamReader(MyFileStream)
-        Variabili.NUM_BYTE = 0
+        Variabili.Num_Byte = 0
         ' The file is sent in blocks of up to 129 characters, each written to the port at once; only
         ' the characters read are sent. Refreshing the timeout after each block keeps a long
         ' transfer from being counted as a failure.
         caratteri_letti = MyStreamReader.Read(leggi, 0, 129)
         Do While (caratteri_letti <> 0)
-            lunghezza_stringa = ""
+            blocco = ""
             For i = 0 To caratteri_letti - 1
-                lunghezza_stringa = lunghezza_stringa & leggi(i)
+                blocco = blocco & leggi(i)
             Next i
-            Invio_Seriale_Immediato(lunghezza_stringa)
+            Invio_Seriale_Immediato(blocco)
             Timout_OnOff(True)
             Funzioni.Delay(0.015)
             caratteri_letti = MyStreamReader.Read(leggi, 0, 129)
